@@ -1000,6 +1000,7 @@ Public Class clsProductActivation
 
         ' Assign passed return by reference arguments
         parmInstallationID = lInstallationID.ToString
+        mInstallationID = parmInstallationID
 
         ' Return a valid user-defined result 
         Return ReturnedInt
@@ -1697,6 +1698,7 @@ Public Class clsProductActivation
         '
         Try
             ReturnedInt = ViewUses()
+            mUses = ReturnedInt
 
         Catch _DllNotFoundException As System.DllNotFoundException
             lErrorMessage = FormatError(cThisProcedure, 0, "Execution Error - " & My.Settings.CA_FILECHCK_MISSING)
@@ -1754,6 +1756,7 @@ Public Class clsProductActivation
         '
         Try
             ReturnedInt = ViewUses(lUsesNum)
+            mUses = ReturnedInt
 
         Catch _DllNotFoundException As System.DllNotFoundException
             lErrorMessage = FormatError(cThisProcedure, 0, "Execution Error - " & My.Settings.CA_FILECHCK_MISSING)

@@ -914,6 +914,7 @@ Public Class clsProductActivation
     End If
 
     parmInstallationID = sbInstallationID.ToString
+    mInstallationID = parmInstallationID
     Return nReturnValue
 
 	End Function
@@ -1511,6 +1512,7 @@ Public Class clsProductActivation
 
 			Try
         nReturnValue = ViewUses()
+        mUses = nReturnValue
 			Catch ex As System.DllNotFoundException
 				sErrMessage = FormatError("ViewUses", 0, "Execution Error - " & My.Settings.CA_FILECHCK_MISSING)
 			Catch ex As Exception
@@ -1554,6 +1556,7 @@ Public Class clsProductActivation
 
 			Try
         nReturnValue = ViewUses(nUseCounter)
+        mUses = nReturnValue
 			Catch ex As System.DllNotFoundException
 				sErrMessage = FormatError("ViewUses", 0, "Execution Error - " & My.Settings.CA_FILECHCK_MISSING)
 			Catch ex As Exception
