@@ -29,6 +29,16 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost:8085/ECOSYSTEM/ControlActivation.asmx")>  _
+        Public ReadOnly Property DrareTra_RenleRex_ControlActivation() As String
+            Get
+                Return CType(Me("DrareTra_RenleRex_ControlActivation"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("A required parameter is missing.")>  _
         Public ReadOnly Property CA_CPROT_ERROR_RETURN_CODE_1() As String
             Get
