@@ -91,6 +91,15 @@ static void computer_id(char *id, size_t size)
              (unsigned)(h >> 16) & 0xFFFF, (unsigned)h & 0xFFFF);
 }
 
+/* A number derived from this computer's ID and the given number. */
+static unsigned long long derive(int number)
+{
+    char source[64];
+    computer_id(source, 40);
+    snprintf(source + strlen(source), 24, "/%d", number);
+    return hash(source);
+}
+
 int ReturnVersion(void)
 {
     const char *version = getenv("FILECHCK_VERSION");
@@ -145,28 +154,22 @@ int GetComputerID(char *id)
 int DisplayInstallationID(char *id)
 {
     table t;
-    char source[64];
     int rc = load_table(&t);
     if (rc) return rc;
-    computer_id(source, 40);
-    snprintf(source + strlen(source), 24, "/%d", t.start);
-    snprintf(id, 100, "%016llX", hash(source));
+    snprintf(id, 100, "%016llX", derive(t.start));
     return 0;
 }
 
 int RemoveLicense(char *code)
 {
     table t;
-    char source[64];
     int rc = load_table(&t);
     if (rc) return rc;
     if (t.removed) return -4;
     t.removed = 1;
     if (save_table(&t)) return -81;
-    computer_id(source, 40);
-    snprintf(source + strlen(source), 24, "/%d", day_number(0));
-    unsigned long long h = hash(source);
-    snprintf(code, 21, "%010llu%010llu", h % 10000000000ULL, hash(source + 1) % 10000000000ULL);
+    unsigned long long h = derive(day_number(0));
+    snprintf(code, 21, "%010llu%010llu", h % 10000000000ULL, h / 10000000000ULL % 10000000000ULL);
     return 0;
 }
 
