@@ -58,13 +58,17 @@ Public Module Service
       lNames.AddNamespace("soap", SOAP)
       lOperation = lRequest.SelectSingleNode("/soap:Envelope/soap:Body/*", lNames).LocalName
     Catch ex As Exception
-      Return Envelope("<soap:Fault><faultcode>soap:Client</faultcode><faultstring>The request is not a SOAP message.</faultstring></soap:Fault>")
+      Return Fault("The request is not a SOAP message.")
     End Try
 
     If Not pRequest.Url.AbsolutePath.EndsWith("/ControlActivation.asmx") OrElse Array.IndexOf(Operations, lOperation) < 0 Then
-      Return Envelope("<soap:Fault><faultcode>soap:Client</faultcode><faultstring>Unknown operation: " & lOperation & "</faultstring></soap:Fault>")
+      Return Fault("Unknown operation: " & lOperation)
     End If
     Return Envelope("<" & lOperation & "Response xmlns=""http://tempuri.org/""><" & lOperation & "Result>FAIL</" & lOperation & "Result></" & lOperation & "Response>")
+  End Function
+
+  Private Function Fault(ByVal pText As String) As String
+    Return Envelope("<soap:Fault><faultcode>soap:Client</faultcode><faultstring>" & pText & "</faultstring></soap:Fault>")
   End Function
 
   Private Function Envelope(ByVal pBody As String) As String
