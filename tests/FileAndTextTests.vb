@@ -69,6 +69,7 @@ Public Class FileAndTextTests
   Public Sub CodesAreSplitIntoBlocksAndJoinedAgain(ByVal pPart As String)
     Dim pa As Object = Create(pPart)
     Assert.Equal("ABCD-EFGH-IJKL", pa.ReformatString("ABCDEFGHIJKL", 4S, "-"c))
+    Assert.Equal("ABCD-EFGH-IJ", pa.ReformatString("ABCDEFGHIJ", 4S, "-"c))
     Assert.Equal("ABCDEFGHIJKL", pa.RemoveDelimiters("ABCD-EFGH IJ/KL"))
   End Sub
 

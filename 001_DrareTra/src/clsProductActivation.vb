@@ -2067,14 +2067,14 @@ Public Class clsProductActivation
         Dim lPosition As Int32 = 0
 
         ' Calculate Upper bound of following For ...Next loop
-        lNumBlocks = CInt(parmString.Length / parmBlockLength) - 1
+        lNumBlocks = CInt(Math.Ceiling(parmString.Length / parmBlockLength)) - 1
 
-        ' The input length must be a whole multiple of parmBlockLength. Example: 12 characters in
-        ' blocks of 4 give 3 blocks, so "ABCDEFGHIJKL" with '-' becomes "ABCD-EFGH-IJKL". An empty
-        ' string gives an upper bound of -1, the loop does not run, and "" is returned.
+        ' Example: 12 characters in blocks of 4 give 3 blocks, so "ABCDEFGHIJKL" with '-' becomes
+        ' "ABCD-EFGH-IJKL"; a shorter last block is kept, so "ABCDEFGHIJ" becomes "ABCD-EFGH-IJ". An
+        ' empty string gives an upper bound of -1, the loop does not run, and "" is returned.
         For lLoopCounter = 0 To lNumBlocks
             lPosition = lLoopCounter * parmBlockLength
-            lNewString = lNewString & parmString.Substring(lPosition, parmBlockLength)
+            lNewString = lNewString & parmString.Substring(lPosition, Math.Min(parmBlockLength, parmString.Length - lPosition))
             ' add delimiter - except for last block
             If Not lLoopCounter = lNumBlocks Then
                 lNewString = lNewString & parmDelimiter

@@ -1852,14 +1852,13 @@ Public Class clsProductActivation
     Dim nEndPositionMultiplier As Integer = 0
     Dim nMaxLoops As Integer = 0
 
-    ' CInt rounds the quotient, and .5 goes to the even number, so the length should be a multiple
-    ' of the block length. With 10 characters in blocks of 4, 2.5 becomes 2 and the last two
-    ' characters are dropped. With 11, 2.75 becomes 3 and the third Substring throws.
-    nMaxLoops = CInt(parmString.Length / parmBlockLength) - 1
+    ' A length that is not a multiple of the block length ends in a shorter block: 10 characters in
+    ' blocks of 4 give "ABCD-EFGH-IJ".
+    nMaxLoops = CInt(Math.Ceiling(parmString.Length / parmBlockLength)) - 1
 
     For nCounter = 0 To nMaxLoops
       nEndPositionMultiplier = nCounter * parmBlockLength
-      sBuilder = sBuilder & parmString.Substring(nEndPositionMultiplier, parmBlockLength)
+      sBuilder = sBuilder & parmString.Substring(nEndPositionMultiplier, Math.Min(parmBlockLength, parmString.Length - nEndPositionMultiplier))
       If Not nCounter = nMaxLoops Then
         sBuilder = sBuilder & parmDelimiter
       End If
