@@ -15,17 +15,25 @@ Public Class FileAndTextTests
     Assert.True(pa.ReadProxyFile(lHost, lPort, lUser, lPassword))
     Assert.Equal({"proxy-host.test", "8080", "alice", "pa:ss"}, {lHost, lPort.ToString, lUser, lPassword})
 
+    ' Without a username only the server line is written, and it reads back alone.
+    Assert.True(pa.SaveProxyFile("other-host.test", 3128, "", ""))
+    Assert.True(pa.ReadProxyFile(lHost, lPort, lUser, lPassword))
+    Assert.Equal({"other-host.test", "3128"}, {lHost, lPort.ToString})
+
     Assert.True(pa.DeleteProxyFile())
     Assert.False(IO.File.Exists(AppFile("ProxySettings.txt")))
   End Sub
 
   <Theory, InlineData("001"), InlineData("002")>
-  Public Sub ProxyFileWithoutHyphenIsRefused(ByVal pPart As String)
+  Public Sub ProxyFileWithoutHyphenIsRefusedAndAThirdLineLeavesItWritable(ByVal pPart As String)
     Dim pa As Object = Create(pPart)
     Dim lHost As String = "", lPort As Integer = 0, lUser As String = "", lPassword As String = ""
     IO.File.WriteAllText(AppFile("ProxySettings.txt"), "8080proxyhost" & vbLf)
     Try
       Assert.False(pa.ReadProxyFile(lHost, lPort, lUser, lPassword))
+      IO.File.WriteAllText(AppFile("ProxySettings.txt"), "8080-proxyhost" & vbLf & "x" & vbLf & vbLf)
+      pa.ReadProxyFile(lHost, lPort, lUser, lPassword)
+      Assert.True(pa.SaveProxyFile("proxyhost", 8080, "", ""))
     Finally
       pa.DeleteProxyFile()
     End Try

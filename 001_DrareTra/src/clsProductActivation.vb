@@ -2004,16 +2004,16 @@ Public Class clsProductActivation
         ' Read proxy information from file
         Try
             Dim oFileStream As New System.IO.FileStream(mApplicationPath & "\" & PROXYFILE, IO.FileMode.Open, IO.FileAccess.Read)
-            Dim oStreamReader As New System.IO.StreamReader(oFileStream)
+            Using oStreamReader As New System.IO.StreamReader(oFileStream)
 
-            ' The file holds at most two lines. A third line overflows lProxyValues(1), and that
-            ' exception is handled like an unreadable file, which falls back to GetExistingProxy.
-            Do While oStreamReader.Peek >= 0
-                lProxyValues(lCount) = oStreamReader.ReadLine
-                lCount = lCount + 1
-            Loop
+                ' The file holds at most two lines. A third line overflows lProxyValues(1), and that
+                ' exception is handled like an unreadable file, which falls back to GetExistingProxy.
+                Do While oStreamReader.Peek >= 0
+                    lProxyValues(lCount) = oStreamReader.ReadLine
+                    lCount = lCount + 1
+                Loop
 
-            oStreamReader.Close()
+            End Using
 
         Catch ex As Exception
             ' Can't read from file, use IE settings ( if any )
@@ -2033,6 +2033,10 @@ Public Class clsProductActivation
         End Try
 
         ' Extract proxy username & password ( optional )
+        If lProxyValues(1) = "" Then
+            ReadProxyFile = True
+            Exit Function
+        End If
         Try
             lUsernamePassword = Decrypt(lProxyValues(1))
 

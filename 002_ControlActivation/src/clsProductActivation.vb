@@ -1788,14 +1788,14 @@ Public Class clsProductActivation
 
     Try
       Dim fs As New FileStream(mApplicationPath & "\" & PROXYFILE, FileMode.Open, FileAccess.Read)
-      Dim sr As New StreamReader(fs)
+      Using sr As New StreamReader(fs)
 
-      Do While sr.Peek >= 0
-        sInput(nCounter) = sr.ReadLine()
-        nCounter += 1
-      Loop
+        Do While sr.Peek >= 0
+          sInput(nCounter) = sr.ReadLine()
+          nCounter += 1
+        Loop
 
-      sr.Close()
+      End Using
 
     Catch ex As Exception
 
@@ -1820,6 +1820,11 @@ Public Class clsProductActivation
       Return bAns
 
     End Try
+
+    ' The credential line is optional: SaveProxyFile writes none without a username.
+    If sInput(1) = "" Then
+      Return True
+    End If
 
     ' Host and port are already written to the ByRef arguments, so they stay set even when the
     ' credential line fails and False is returned.
