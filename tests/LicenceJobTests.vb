@@ -85,6 +85,11 @@ Public Class LicenceJobTests
     pa.ProxyPassword = "secret"
     AssertRefused(Sub() pa.nInternetActivate("LICENCE-KEY"), "InternetActivate", -69, "The licence number is not authorized.")
     Assert.Null(pa.LicenseNumber)
+
+    ' A failed credential step is reported with its own text.
+    Environment.SetEnvironmentVariable("FILECHCK_VERSION", "592")
+    AssertRefused(Sub() pa.nInternetActivate("LICENCE-KEY"), "InternetActivate", 0, "EnterAuthenticationInformation".PadRight(50) & _
+      ":0    :Error:Execution Error - This function is not allowed with this version of the activation library.")
   End Sub
 
   <Theory, InlineData("001"), InlineData("002")>

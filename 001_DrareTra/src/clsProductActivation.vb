@@ -1273,7 +1273,7 @@ Public Class clsProductActivation
                 If Not lProxyUsername = "" Then
                     Try
                         ' An error rethrown from this inner handler lands in the outer Catch
-                        ' below. That handler replaces its text with the generic code-30 message.
+                        ' below, which keeps its text.
                         lReturnValue = nEnterAuthenticationInformation(lProxyUsername, lProxyPassword)
                     Catch ex As Exception
                         lErrorMessage = FormatError(cThisProcedure, 0, "Execution Error - " & ex.Message)
@@ -1288,6 +1288,9 @@ Public Class clsProductActivation
 
         Catch _DllNotFoundException As System.DllNotFoundException
             lErrorMessage = FormatError(cThisProcedure, 0, "Execution Error - " & My.Settings.CA_FILECHCK_MISSING)
+
+        Catch _ApplicationException As System.ApplicationException
+            ' lErrorMessage already holds the text of the failed credential step.
 
         Catch _Exception As System.Exception
             lErrorMessage = FormatError(cThisProcedure, 0, "Execution Error - " & My.Settings.CA_CPROT_ERROR_RETURN_CODE_30)

@@ -1130,6 +1130,9 @@ Public Class clsProductActivation
 
       sErrMessage = FormatError("InternetActivate", 0, "Execution Error - " & My.Settings.CA_FILECHCK_MISSING)
 
+    Catch ex As ApplicationException
+      ' sErrMessage already holds the text of the failed credential step.
+
     Catch ex As Exception
       sErrMessage = FormatError("InternetActivate", 0, "Execution Error - " & My.Settings.CA_CPROT_ERROR_RETURN_CODE_30)
 
@@ -1188,6 +1191,9 @@ Public Class clsProductActivation
 
         Catch ex As System.DllNotFoundException
           sErrMessage = FormatError("InternetActivate", 0, "Execution Error - " & My.Settings.CA_FILECHCK_MISSING)
+
+        Catch ex As ApplicationException
+          ' sErrMessage already holds the text of the failed credential step.
 
         Catch ex As Exception
           sErrMessage = FormatError("InternetActivate", 0, "Execution Error - " & My.Settings.CA_CPROT_ERROR_RETURN_CODE_30)
