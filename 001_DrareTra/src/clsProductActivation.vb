@@ -68,9 +68,7 @@ Public Class clsProductActivation
     Private mHostName As String = "www.internetactivation.com"
 
     ''' <summary>
-    ''' Both files live under mApplicationPath. ReadLicenseFile and WriteLicenseFile spell the
-    ''' licence file name as a literal that must stay equal to LICENSEFILE, which DeleteLicenseFile
-    ''' uses.
+    ''' Both files live under mApplicationPath.
     ''' </summary>
     Private Const PROXYFILE As String = "ProxySettings.txt"
     Private Const LICENSEFILE As String = "License.txt"
@@ -1305,7 +1303,7 @@ Public Class clsProductActivation
 
         ' -73 is singled out with a fixed text and code 0 in the message, instead of the setting
         ' text nErrorMessage would give.
-        If ReturnedInt = -73 Then
+        If ReturnedInt = CPROT_CUSTOMER_REGISTRATION_REQUIRED Then
             lErrorMessage = FormatError(cThisProcedure, 0, "Execution Error - Registration Required")
             Dim lError2 As New System.ApplicationException(lErrorMessage)
             Throw lError2
@@ -1947,7 +1945,7 @@ Public Class clsProductActivation
         ' returns True.
         ReadLicenseFile = False
         Try
-            Dim oFileStream As New System.IO.FileStream(mApplicationPath & "\License.txt", IO.FileMode.Open, IO.FileAccess.Read)
+            Dim oFileStream As New System.IO.FileStream(mApplicationPath & "\" & LICENSEFILE, IO.FileMode.Open, IO.FileAccess.Read)
             Dim oStreamReader As New System.IO.StreamReader(oFileStream)
             parmLicenseNumber = oStreamReader.ReadLine
             oStreamReader.Close()
@@ -2182,7 +2180,7 @@ Public Class clsProductActivation
         ' single line ReadLicenseFile reads back.
         WriteLicenseFile = False
         Try
-            Dim oFileStream As New System.IO.FileStream(mApplicationPath & "\License.txt", IO.FileMode.Create, IO.FileAccess.Write)
+            Dim oFileStream As New System.IO.FileStream(mApplicationPath & "\" & LICENSEFILE, IO.FileMode.Create, IO.FileAccess.Write)
             Dim oStreamWriter As New System.IO.StreamWriter(oFileStream)
             oStreamWriter.WriteLine(parmLicenseNumber)
             oStreamWriter.Close()
