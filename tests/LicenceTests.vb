@@ -1,9 +1,9 @@
 Imports Xunit
 
 ''' <summary>
-''' The licence jobs of both wrappers, through the filechck stand-in, each test on a new trial.
+''' The licence functions of both wrappers, through the filechck stand-in, each test on a new trial.
 ''' </summary>
-Public Class LicenceJobTests
+Public Class LicenceTests
   Implements IDisposable
 
   Private ReadOnly mTable As String = IO.Path.GetTempFileName()
